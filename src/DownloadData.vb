@@ -333,8 +333,8 @@ L0:
             ' The other fields are BCD, with tens in the high nibble and units in the low one, so
             ' 12 becomes 1*16+2 = &H12.
             outTime(2) = i1 * 16 + Month(Now) - i1 * 10
-            i1 = Day(Now) \ 10
-            outTime(3) = i1 * 16 + Day(Now) - i1 * 10
+            i1 = DateAndTime.Day(Now) \ 10
+            outTime(3) = i1 * 16 + DateAndTime.Day(Now) - i1 * 10
             i1 = Hour(Now) \ 10
             outTime(4) = i1 * 16 + Hour(Now) - i1 * 10
             i1 = Minute(Now) \ 10
@@ -354,8 +354,8 @@ L0:
             outTime(2) = l * 16 + Val(Mid(Str(Year(Now)), 4, 2)) - l * 10
             l = Month(Now) \ 10
             outTime(3) = l * 16 + Month(Now) - l * 10
-            l = Day(Now) \ 10
-            outTime(4) = l * 16 + Day(Now) - l * 10
+            l = DateAndTime.Day(Now) \ 10
+            outTime(4) = l * 16 + DateAndTime.Day(Now) - l * 10
             SerialPort1.Write(outTime, 0, 5)
             Threading.Thread.Sleep(200)
             ReDim outTime(7)
@@ -393,8 +393,8 @@ L0:
             outTime(1) = i1 * 16 + Val(Mid(Str(Year(Now)), 4, 2)) - i1 * 10
             i1 = Month(Now) \ 10
             outTime(2) = i1 * 16 + Month(Now) - i1 * 10
-            i1 = Day(Now) \ 10
-            outTime(3) = i1 * 16 + Day(Now) - i1 * 10
+            i1 = DateAndTime.Day(Now) \ 10
+            outTime(3) = i1 * 16 + DateAndTime.Day(Now) - i1 * 10
             i1 = Hour(Now) \ 10
             outTime(4) = i1 * 16 + Hour(Now) - i1 * 10
             i1 = Minute(Now) \ 10
@@ -415,8 +415,8 @@ L0:
             outTime(2) = l * 16 + Val(Mid(Str(Year(Now)), 4, 2)) - l * 10
             l = Month(Now) \ 10
             outTime(3) = l * 16 + Month(Now) - l * 10
-            l = Day(Now) \ 10
-            outTime(4) = l * 16 + Day(Now) - l * 10
+            l = DateAndTime.Day(Now) \ 10
+            outTime(4) = l * 16 + DateAndTime.Day(Now) - l * 10
             SerialPort1.Write(outTime, 0, 5)
             Threading.Thread.Sleep(200)
             ReDim outTime(7)

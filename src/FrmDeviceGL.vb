@@ -56,9 +56,9 @@ Public Class FrmDeviceGL
         DataGridView1.Columns(1).Width = 150
         DataGridView1.Columns(2).Width = 100
         DataGridView1.Columns(3).Width = 150
-        ' Column 4 holds the id and is hidden by zero width. Delete and change-route read it by
-        ' index, so the column order in the select must stay as it is.
-        DataGridView1.Columns(4).Width = 0
+        ' Column 4 holds the id and is hidden (a zero width is refused here). Delete and
+        ' change-route read it by index, so the column order in the select must stay as it is.
+        DataGridView1.Columns(4).Visible = False
         '禁用修改序号，设备号，所属路线列可编辑。
         DataGridView1.Columns(0).ReadOnly = True
         DataGridView1.Columns(2).ReadOnly = True
@@ -216,7 +216,7 @@ L1:
     End Sub
 
 
-    Private Function AdoCommand(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Command
+    Friend Shared Function AdoCommand(ByVal sql As String, ByVal ParamArray values() As String) As ADODB.Command
         Dim cmd As New ADODB.Command
         cmd.ActiveConnection = ConnDB.conn
         cmd.CommandText = sql
