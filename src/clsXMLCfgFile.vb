@@ -9,7 +9,7 @@ Public Class clsXMLCfgFile
 
     Public Sub New(ByVal aFileName As String)
         FileName = aFileName
-        If Not IO.Path.IsPathRooted(FileName) Then FileName = IO.Path.Combine(Application.StartupPath, FileName)
+        If Not IO.Path.IsPathRooted(FileName) Then FileName = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, FileName)
     End Sub
 
     Private Function Load() As XmlDocument

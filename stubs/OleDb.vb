@@ -21,7 +21,7 @@ Namespace Global.System.Data.OleDb
                 If Not {"(local)", ".", "localhost"}.Contains(CStr(settings("data source")).ToLowerInvariant()) Then
                     Throw New InvalidOperationException("SQL Server not found: " & CStr(settings("data source")))
                 End If
-                file = IO.Path.Combine(Application.StartupPath, "data", settings("initial catalog") & ".mdb")
+                file = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", settings("initial catalog") & ".mdb")
             Else
                 file = CStr(settings("data source")).Replace("\"c, IO.Path.DirectorySeparatorChar)
             End If
