@@ -1,5 +1,6 @@
 Imports Mono.Data.Sqlite
 Imports System.Reflection
+Imports System.IO.Ports
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Module TestSupport
@@ -64,3 +65,29 @@ Module TestSupport
         Return texts
     End Function
 End Module
+
+''' <summary>
+''' The device stand-in on a pseudo-terminal named port in the current folder, from the given state
+''' file lines; Dispose stops it.
+''' </summary>
+Class DeviceLine
+    Implements IDisposable
+    Public ReadOnly StateFile As String = IO.Path.GetTempFileName()
+    Private ReadOnly Socat As Process
+
+    Sub New(ByVal port As String, ByVal ParamArray state() As String)
+        IO.File.WriteAllLines(StateFile, state)
+        Dim device As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Device.exe")
+        Socat = Process.Start("socat", "PTY,link=" & port & ",raw,echo=0 EXEC:""mono " & device & " " & StateFile & """")
+        Dim started As Date = Now
+        While Not IO.File.Exists(port) AndAlso Now < started.AddSeconds(10)
+            Threading.Thread.Sleep(50)
+        End While
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Socat.Kill()
+        Socat.WaitForExit()
+    End Sub
+End Class
