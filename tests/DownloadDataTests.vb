@@ -36,12 +36,15 @@ Public Class DownloadDataTests
     End Sub
 
     <Fact>
-    Public Sub ClearsTheRecordsAndTurnsTheAlarmOff()
-        Using New DeviceLine(Port, "668899", "1234", "0", "1201100000 0012AB34")
-            Assert.True(Dellog(New SerialPort, Port))
-            Assert.Equal("0", GetLogNum(New SerialPort, Port))
-            Assert.True(SetAlerts(New SerialPort, Port))
-        End Using
+    Public Sub ClearsTheRecordsOnBothVersionsAndTurnsTheAlarmOff()
+        For Each version As String In {"668899", "668898"}
+            Using New DeviceLine(Port, version, "1234", "0", "1201100000 0012AB34")
+                Assert.True(Dellog(New SerialPort, Port))
+                Assert.Equal(version, divceVersion)
+                Assert.Equal("0", GetLogNum(New SerialPort, Port))
+                Assert.True(SetAlerts(New SerialPort, Port))
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -65,15 +68,6 @@ Public Class DownloadDataTests
         Using New DeviceLine(Port, "668899", "1234", "0")
             Assert.True(SetDevicenum(New SerialPort, Port, "5678"))
             Assert.Equal("5678", GetMachNum(New SerialPort, Port))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub ClearsOnTheOlderVersion()
-        Using New DeviceLine(Port, "668898", "1234", "0", "1201100000 0012AB34")
-            Assert.True(Dellog(New SerialPort, Port))
-            Assert.Equal("668898", divceVersion)
-            Assert.Equal("0", GetLogNum(New SerialPort, Port))
         End Using
     End Sub
 
