@@ -211,7 +211,7 @@ L1:
         AdoCommand(delJQSQL, DeviceNum).Execute()
         ' The row is removed without a reload, so the numbers in column 0 stay as they were until
         ' the next load.
-        DataGridView1.Rows.RemoveAt(mySelRow)
+        DataGridView1.Rows(mySelRow).DataBoundItem.Delete()
 
     End Sub
 

@@ -51,26 +51,15 @@ Namespace Global.CrystalDecisions.Windows.Forms
 
         Public ActiveViewIndex As Integer
         Public ToolPanelView As ToolPanelViewType
+        Public ShowExportButton As Boolean
         Friend ReadOnly Header As New Label With {.Dock = DockStyle.Top, .AutoSize = True}
         Friend ReadOnly Grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
-        Friend ReadOnly ExportButton As New Button With {.Dock = DockStyle.Top, .Text = "Export", .Visible = False}
         Private Source As CrystalReports.Engine.ReportClass
 
         Public Sub New()
             Controls.Add(Grid)
             Controls.Add(Header)
-            Controls.Add(ExportButton)
-            AddHandler ExportButton.Click, AddressOf Export
         End Sub
-
-        Public Property ShowExportButton() As Boolean
-            Get
-                Return ExportButton.Visible
-            End Get
-            Set(ByVal value As Boolean)
-                ExportButton.Visible = value
-            End Set
-        End Property
 
         Public Property ReportSource() As Object
             Get
@@ -92,13 +81,6 @@ Namespace Global.CrystalDecisions.Windows.Forms
             Source.Init()
             Header.Text = String.Join("  ", From s In Source.Sections From t In s.ReportObjects.Values Select t.Text)
             Grid.DataSource = Source.DataSource
-        End Sub
-
-        ''' <summary>Writes the rows to a tab-separated text file.</summary>
-        Private Sub Export(ByVal sender As Object, ByVal e As EventArgs)
-            Dim dialog As New SaveFileDialog With {.Filter = "Text|*.txt"}
-            If Source Is Nothing OrElse Source.DataSource Is Nothing OrElse dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
-            IO.File.WriteAllLines(dialog.FileName, From r As DataRow In Source.DataSource.Rows Select String.Join(vbTab, r.ItemArray))
         End Sub
     End Class
 End Namespace

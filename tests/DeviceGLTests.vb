@@ -91,7 +91,7 @@ Public Class DeviceGLTests
         AnswerMessage()
         Form.tsbtnDell.PerformClick()
         Assert.Equal("1,3", Query(File, "select id from MachineInfo"))
-        Assert.Equal(2, Form.DataGridView1.Rows.Count)
+        Assert.Equal({"1 Gate 1001 East", "3 Hall 1003 East"}, Rows())
     End Sub
 
     <Fact>

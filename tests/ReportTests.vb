@@ -49,7 +49,6 @@ Public Class ReportTests
                 Assert.Equal("巡检记录报表", f.Text)
                 Assert.StartsWith("巡检记录报表  路线名称  设备名称  设备号  卡号  巡检时间  备注  id  使用单位：  ", viewer.Header.Text)
                 Assert.EndsWith(If(guestLtd = "", "Wang", guestLtd), viewer.Header.Text)
-                Assert.False(viewer.ExportButton.Visible)
             End Using
         Next
     End Sub
