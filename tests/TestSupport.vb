@@ -1,6 +1,5 @@
 Imports Mono.Data.Sqlite
 Imports System.Reflection
-Imports System.IO.Ports
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Module TestSupport
