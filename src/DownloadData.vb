@@ -99,6 +99,7 @@ Module DownloadData
                 Return False
             End If
         Catch ex As Exception
+            SerialPort1.Close()
             Return False
         End Try
     End Function
@@ -118,7 +119,7 @@ Module DownloadData
         SerialPort1.Write(nl, 0, 1)
         TimeDelay(150)
         l = SerialPort1.BytesToRead
-        If l < 2 Then
+        If l < 6 Then
             MessageBox.Show("通讯中断", "提示", MessageBoxButtons.OK, MessageBoxIcon.Error)
             SerialPort1.DiscardInBuffer()
             SerialPort1.Close()
@@ -194,7 +195,7 @@ Module DownloadData
         SerialPort1.Write(sEnd, 0, 1)
         Threading.Thread.Sleep(150)
         l = SerialPort1.BytesToRead
-        If l < 2 Then
+        If l < 6 Then
             MsgBox("通信中断", MsgBoxStyle.OkOnly, "提示")
             SerialPort1.DiscardInBuffer()
             SerialPort1.Close()
@@ -242,6 +243,7 @@ Module DownloadData
             Return logha
         Catch ex As Exception
             MessageBox.Show(Err.Description)
+            SerialPort1.Close()
             Return ""
         End Try
     End Function
@@ -280,6 +282,7 @@ Module DownloadData
         SerialPort1.Close()
         Exit Function
 L0:
+        SerialPort1.Close()
         Return False
     End Function
     '解忙
@@ -310,6 +313,7 @@ L0:
             SerialPort1.Close()
             Return rst
         Catch ex As Exception
+            SerialPort1.Close()
             Return False
         End Try
     End Function
@@ -377,6 +381,7 @@ L0:
         Return True
 L0:
         MsgBox(Err.Description, MsgBoxStyle.Critical, "Error")
+        SerialPort1.Close()
         Return False
     End Function
     Public Function setTime_9(ByVal SerialPort1 As SerialPort, ByVal usbport As String) As Boolean
@@ -438,6 +443,7 @@ L0:
         Return True
 L0:
         MsgBox(Err.Description, MsgBoxStyle.Critical, "Error")
+        SerialPort1.Close()
         Return False
     End Function
     Public Function SetDevicenum(ByVal SerialPort1 As SerialPort, ByVal usbport As String, ByVal Devicenum As String) As Boolean '设置设卡器编号
@@ -446,13 +452,14 @@ L0:
             ReDim sEnd(0)
             ReDim bl(10)
 
+            ' An empty number or one longer than four digits is not sent.
+            If Len(Devicenum) < 1 Or Len(Devicenum) > 4 Then Return False
             If ConnectDivce(SerialPort1, usbport) = False Then
                 Return False
             End If
             bl(0) = &H37
             ' Digits are right-aligned to end at bl(7), each as its value 0-9, so "123" fills
-            ' bl(5..7) with 1,2,3. An empty string or one longer than four characters matches no
-            ' case, and &H37 followed by ten zero bytes is still sent.
+            ' bl(5..7) with 1,2,3.
             Select Case (Len(Devicenum) - 1)
                 Case 0
                     bl(1) = 0
@@ -510,6 +517,7 @@ L0:
             Return True
         Catch ex As Exception
             MsgBox(Err.Description)
+            SerialPort1.Close()
             Return False
         End Try
     End Function
@@ -547,6 +555,7 @@ L0:
             SerialPort1.Close()
             Return TimeDiff(divtime, Now)
         Catch ex As Exception
+            SerialPort1.Close()
             Return False
         End Try
     End Function
@@ -618,12 +627,11 @@ L0:
         Dim ymx As String = Mid(dHex, 5, 2)
 
         Dim yy As String
-        ' Records hold no year. A month later than the current one is taken as last year, except
-        ' in February, when the current year is kept. In January, a record for month 12 gets the
-        ' previous year.
+        ' Records hold no year. A month later than the current one is taken as last year, so in
+        ' January a record for month 12 gets the previous year.
         If CInt(Trim(Str(ymx))) > Month(Now) Then
             If Month(Now) = 2 Then
-                yy = Year(Now)
+                yy = Year(Now) - 1
             Else
                 yy = Year(Now) - 1
             End If

@@ -18,6 +18,7 @@ Public Class FrmDeviceGL
         cn.Open()
         Dim route_id As String, route_name As String
         If TreeViewRoute.Nodes.Count = 0 Then
+            cn.Close()
             Exit Sub
         End If
 
@@ -309,6 +310,7 @@ L1:
             MessageBox.Show(MachNum & rm.getstring("str15"), rm.getstring("str12"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End If
+        rs.Close()
         Me.LoadDevice()
         Me.DataGVBcolor()
         If DataGridView1.Rows.Count = 0 Then
@@ -357,8 +359,8 @@ L1:
                     f.TxtMachineNumber.Text = MachNum
                     f.TxtMachineName.Text = MachNum
                     f.ShowDialog()
-                    ' Counted once the dialog closes, whether or not the user saved.
-                    intcount = intcount + 1
+                    ' Counted only when the user saved.
+                    If f.DialogResult = DialogResult.OK Then intcount = intcount + 1
                 End If
 
                 rs.Close()

@@ -33,6 +33,7 @@ Public Class FrmMachineAdd
         If CheckInput() = False Then Exit Sub
         FrmDeviceGL.AdoCommand("insert into MachineInfo (MachineName, MachineNumber, grid) values (?, ?, ?)", _
             TxtMachineName.Text.Trim, TxtMachineNumber.Text.Trim, cmbRoute.SelectedItem.value).Execute()
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 

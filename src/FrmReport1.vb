@@ -29,15 +29,16 @@ Public Class FrmReport1
         Dim mycmd As OleDbCommand = New OleDbCommand
         Dim da As New OleDbDataAdapter
         Dim ds As New DataSet
-        Dim connection As New OleDbConnection(constr)
-        connection.Open()
-        mycmd.CommandText = myReportStr1
-        mycmd.Connection = connection
-        da = New OleDbDataAdapter(mycmd)
-        Dim dt As New DataTable
-        da.Fill(dt)
-        Me.CrystalReport11.SetDataSource(dt)
-        Me.CrystalReportViewer1.ReportSource = Me.CrystalReport11
+        Using connection As New OleDbConnection(constr)
+            connection.Open()
+            mycmd.CommandText = myReportStr1
+            mycmd.Connection = connection
+            da = New OleDbDataAdapter(mycmd)
+            Dim dt As New DataTable
+            da.Fill(dt)
+            Me.CrystalReport11.SetDataSource(dt)
+            Me.CrystalReportViewer1.ReportSource = Me.CrystalReport11
+        End Using
 
 
     End Sub

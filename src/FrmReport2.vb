@@ -19,15 +19,16 @@ Public Class FrmReport2
             Dim mycmd As OleDbCommand = New OleDbCommand
             Dim da As New OleDbDataAdapter
             Dim ds As New DataSet
-            Dim connection As New OleDbConnection(constr)
-            connection.Open()
-            mycmd.CommandText = myReportStr2
-            mycmd.Connection = connection
-            da = New OleDbDataAdapter(mycmd)
-            Dim dt As New DataTable
-            da.Fill(dt)
-            Me.CrystalReport21.SetDataSource(dt)
-            Me.CrystalReportViewer1.ReportSource = Me.CrystalReport21
+            Using connection As New OleDbConnection(constr)
+                connection.Open()
+                mycmd.CommandText = myReportStr2
+                mycmd.Connection = connection
+                da = New OleDbDataAdapter(mycmd)
+                Dim dt As New DataTable
+                da.Fill(dt)
+                Me.CrystalReport21.SetDataSource(dt)
+                Me.CrystalReportViewer1.ReportSource = Me.CrystalReport21
+            End Using
 
         Catch ex As Exception
             ' A failure while connecting or running the query is shown here instead of being

@@ -35,12 +35,12 @@ Namespace MydataDataSetTableAdapters
         ''' Reads every PatrolTime row over constr and returns how many were read.
         ''' </summary>
         Public Function FillBy(ByVal dataTable As MydataDataSet.PatrolTimeDataTable) As Integer
-            Dim connection As New OleDb.OleDbConnection(constr)
-            connection.Open()
-            Dim command As New OleDb.OleDbCommand With {.CommandText = "SELECT id, routeid, BeginTime, EndTime FROM PatrolTime", .Connection = connection}
-            If ClearBeforeFill Then dataTable.Clear()
-            FillBy = New OleDb.OleDbDataAdapter(command).Fill(dataTable)
-            connection.Close()
+            Using connection As New OleDb.OleDbConnection(constr)
+                connection.Open()
+                Dim command As New OleDb.OleDbCommand With {.CommandText = "SELECT id, routeid, BeginTime, EndTime FROM PatrolTime", .Connection = connection}
+                If ClearBeforeFill Then dataTable.Clear()
+                FillBy = New OleDb.OleDbDataAdapter(command).Fill(dataTable)
+            End Using
         End Function
     End Class
 End Namespace

@@ -7,6 +7,7 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
+        Implements IDisposable
         Public ConnectionString As String
         Friend Sqlite As SqliteConnection
 
@@ -32,6 +33,10 @@ Namespace Global.System.Data.OleDb
 
         Public Sub Close()
             Sqlite.Close()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If Sqlite IsNot Nothing Then Sqlite.Close()
         End Sub
     End Class
 
@@ -75,7 +80,9 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Function Fill(ByVal dataTable As DataTable) As Integer
-            Return New SqliteDataAdapter(Command.ToSqlite()).Fill(dataTable)
+            Using sqlite As SqliteCommand = Command.ToSqlite()
+                Return New SqliteDataAdapter(sqlite).Fill(dataTable)
+            End Using
         End Function
     End Class
 End Namespace

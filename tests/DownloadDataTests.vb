@@ -36,6 +36,20 @@ Public Class DownloadDataTests
     End Sub
 
     <Fact>
+    Public Sub StopsOnAShortCountReply()
+        Environment.SetEnvironmentVariable("DEVICE_SHORT_REPLY", "18")
+        Using New DeviceLine(Port, "668899", "1234", "0", "0101100000 0012AB34")
+            Environment.SetEnvironmentVariable("DEVICE_SHORT_REPLY", Nothing)
+            Dim messages As List(Of String) = AnswerMessage()
+            Assert.False(downLogFromDevice(New SerialPort, Port))
+            Assert.Equal("通讯中断", messages.Single())
+            messages = AnswerMessage()
+            Assert.Equal("", GetLogNum(New SerialPort, Port))
+            Assert.Equal("通信中断", messages.Single())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClearsTheRecordsOnBothVersionsAndTurnsTheAlarmOff()
         For Each version As String In {"668899", "668898"}
             Using New DeviceLine(Port, version, "1234", "0", "1201100000 0012AB34")

@@ -40,6 +40,7 @@ Public Class ReportTests
     Public Sub Report1ShowsTheRowsAndCaptionsWithGuestLtdForTheUser()
         LoginUserName = "Wang"
         myReportStr1 = "select DeviceNum, CardNum from ReadRecord"
+        Dim openFiles As Integer = OpenHandles(File)
         For Each guestLtd As String In {"", "Acme Ltd"}
             WriteConfigInfo("system", "GuestLtd", guestLtd, "myconfig.xml")
             Using f As New FrmReport1
@@ -50,16 +51,25 @@ Public Class ReportTests
                 Assert.StartsWith("巡检记录报表  路线名称  设备名称  设备号  卡号  巡检时间  备注  id  使用单位：  ", viewer.Header.Text)
                 Assert.EndsWith(If(guestLtd = "", "Wang", guestLtd), viewer.Header.Text)
             End Using
+            Assert.Equal(openFiles, OpenHandles(File))
         Next
     End Sub
 
     <Fact>
     Public Sub Report2ShowsItsQueryOrClosesWhenEmpty()
         myReportStr2 = "select MachineNumber from MachineInfo"
+        Dim openFiles As Integer = OpenHandles(File)
         Using f As New FrmReport2
             f.Show()
             Assert.Equal({"1001", "1002"}, From r As DataGridViewRow In f.CrystalReportViewer1.Grid.Rows Select r.Cells(0).Value)
         End Using
+        myReportStr2 = "select MachineNumber from NoSuchTable"
+        Using f As New FrmReport2
+            Dim messages As List(Of String) = AnswerMessage()
+            f.Show()
+            Assert.Contains("NoSuchTable", messages.Single())
+        End Using
+        Assert.Equal(openFiles, OpenHandles(File))
         myReportStr2 = ""
         Dim empty As New FrmReport2
         ' The form disposes itself in Load, so Show may find it disposed.
@@ -73,9 +83,11 @@ Public Class ReportTests
             f.Show()
             f.FillByToolStripButton.PerformClick()
             Assert.Equal(2, f.MydataDataSet1.PatrolTime.Rows.Count)
+            Assert.Equal(2, f.ReportViewer1.Grid.Rows.Count)
             Query(File, "delete from PatrolTime where id = 1")
             f.FillByToolStripButton.PerformClick()
             Assert.Equal(New Date(2026, 12, 2, 8, 0, 0), f.MydataDataSet1.PatrolTime.Rows.Cast(Of DataRow).Single()("BeginTime"))
+            Assert.Equal(New Date(2026, 12, 2, 8, 0, 0), f.ReportViewer1.Grid.Rows(0).Cells("BeginTime").Value)
         End Using
     End Sub
 End Class

@@ -35,6 +35,11 @@ Module TestSupport
         End Using
     End Function
 
+    ''' <summary>How many of this process's open files are the given file.</summary>
+    Function OpenHandles(ByVal file As String) As Integer
+        Return IO.Directory.GetFiles("/proc/self/fd").Count(Function(fd) Mono.Unix.UnixPath.TryReadLink(fd) = file)
+    End Function
+
     ''' <summary>
     ''' Once a visible form of the given type name opens (a dialog or message box), runs answer on it.
     ''' The texts of the message boxes answered are kept in Messages.

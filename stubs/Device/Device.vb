@@ -4,6 +4,8 @@
 '   from this machine's clock in seconds, then one record a line: MMddHHmmss and the card number
 '   in eight hex digits.
 ' socat links a pseudo-terminal as COM<n> to this program. Every change is saved to the file.
+' A command's hex code (such as 18) in the environment variable DEVICE_SHORT_REPLY makes this device
+' answer that command with its first three bytes only.
 Module Device
 
     Private StateFile As String
@@ -12,6 +14,7 @@ Module Device
     Private NextRecord As Integer
     Private ReadOnly Input As IO.Stream = Console.OpenStandardInput()
     Private ReadOnly Output As IO.Stream = Console.OpenStandardOutput()
+    Private ReadOnly ShortReply As String = Environment.GetEnvironmentVariable("DEVICE_SHORT_REPLY")
 
     Sub Main(ByVal args() As String)
         StateFile = args(0)
@@ -78,6 +81,7 @@ Module Device
 
     Private Sub Reply(ByVal ParamArray values() As Integer)
         Dim bytes() As Byte = values.Select(Function(v) CByte(v)).ToArray()
+        If Hex(values(0)) = ShortReply Then bytes = bytes.Take(3).ToArray()
         Output.Write(bytes, 0, bytes.Length)
         Output.Flush()
     End Sub
