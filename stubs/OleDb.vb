@@ -57,7 +57,9 @@ Namespace Global.System.Data.OleDb
         End Function
 
         Public Function ExecuteNonQuery() As Integer
-            Return ToSqlite().ExecuteNonQuery()
+            Using sqlite As SqliteCommand = ToSqlite()
+                Return sqlite.ExecuteNonQuery()
+            End Using
         End Function
     End Class
 
