@@ -33,7 +33,7 @@ Partial Class FrmDeviceGL
         Me.tsbtnAddDevice = New System.Windows.Forms.ToolStripButton
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator
         Me.tsbtnDell = New System.Windows.Forms.ToolStripButton
-        Me.ToolStripButton3 = New System.Windows.Forms.ToolStripSeparator
+        Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator
         Me.tsbtnChangeRoute = New System.Windows.Forms.ToolStripButton
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator
         Me.tsbtnBack = New System.Windows.Forms.ToolStripButton
@@ -59,7 +59,7 @@ Partial Class FrmDeviceGL
         'ToolStrip1
         '
         Me.ToolStrip1.BackColor = System.Drawing.SystemColors.GradientInactiveCaption
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripLabel1, Me.usbport, Me.ToolStripButton1, Me.tsbtnAddDevice, Me.ToolStripSeparator2, Me.tsbtnDell, Me.ToolStripButton3, Me.tsbtnChangeRoute, Me.ToolStripSeparator1, Me.tsbtnBack, Me.ToolStripSeparator3, Me.ToolStripButton4})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripLabel1, Me.usbport, Me.ToolStripButton1, Me.tsbtnAddDevice, Me.ToolStripSeparator2, Me.tsbtnDell, Me.ToolStripSeparator4, Me.tsbtnChangeRoute, Me.ToolStripSeparator1, Me.tsbtnBack, Me.ToolStripSeparator3, Me.ToolStripButton4})
         resources.ApplyResources(Me.ToolStrip1, "ToolStrip1")
         Me.ToolStrip1.Name = "ToolStrip1"
         '
@@ -94,10 +94,10 @@ Partial Class FrmDeviceGL
         resources.ApplyResources(Me.tsbtnDell, "tsbtnDell")
         Me.tsbtnDell.Name = "tsbtnDell"
         '
-        'ToolStripButton3
+        'ToolStripSeparator4
         '
-        Me.ToolStripButton3.Name = "ToolStripButton3"
-        resources.ApplyResources(Me.ToolStripButton3, "ToolStripButton3")
+        Me.ToolStripSeparator4.Name = "ToolStripSeparator4"
+        resources.ApplyResources(Me.ToolStripSeparator4, "ToolStripSeparator4")
         '
         'tsbtnChangeRoute
         '
@@ -163,7 +163,7 @@ Partial Class FrmDeviceGL
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents tsbtnAddDevice As System.Windows.Forms.ToolStripButton
     Friend WithEvents tsbtnDell As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents tsbtnChangeRoute As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents tsbtnBack As System.Windows.Forms.ToolStripButton

@@ -9,7 +9,7 @@ Public Class FrmDeviceGL
     End Sub
     Public Sub LoadDevice()
         Dim dt, dt_all As DataTable
-        Dim selectSql1, selectSql2, conFilian As String
+        Dim selectSql1, selectSql2, routeFilter As String
 
         Dim cmd1 As New OleDb.OleDbCommand()
         Dim da1 As New OleDb.OleDbDataAdapter()
@@ -28,18 +28,18 @@ Public Class FrmDeviceGL
         route_name = TreeViewRoute.SelectedNode.Text
 
         If route_id = "" Then
-            conFilian = ""
+            routeFilter = ""
 
         Else
             ' OleDb parameters are positional, so the name "?" is ignored. This clause holds the
             ' only placeholder, which is why a parameter is added only when route_id is set.
-            conFilian = "and t1.grid =?"
+            routeFilter = "and t1.grid =?"
         End If
 
         ' The number column counts ids up to this row's id across all of MachineInfo, not just the
         ' filtered rows. With a route filter the numbers keep their place in the full table: ids
         ' 3, 7, 9 overall with only 7 shown gives 2.
-        selectSql1 = "SELECT (Select count(id) from MachineInfo AS T2 where T2.id<= T1.id) as [" & rm.getstring("str7") & "], MachineName as  [" & rm.getstring("str8") & "],MachineNumber as  [" & rm.getstring("str9") & "],route.routename  as  [" & rm.getstring("str10") & "],t1.id as id FROM MachineInfo as t1,route  where t1.grid=route.routeid  " & conFilian & " order by  ID"
+        selectSql1 = "SELECT (Select count(id) from MachineInfo AS T2 where T2.id<= T1.id) as [" & rm.getstring("str7") & "], MachineName as  [" & rm.getstring("str8") & "],MachineNumber as  [" & rm.getstring("str9") & "],route.routename  as  [" & rm.getstring("str10") & "],t1.id as id FROM MachineInfo as t1,route  where t1.grid=route.routeid  " & routeFilter & " order by  ID"
 
         cmd1.CommandText = selectSql1
         cmd1.Connection = cn
@@ -199,17 +199,16 @@ L1:
 
 
     Private Sub tsbtnDell_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnDell.Click
-        Dim DeviceNum As String, delJQSQL As String
+        Dim DeviceId As String, delJQSQL As String
         If DataGridView1.Rows.Count = 0 Then
             Exit Sub
         End If
         If MessageBox.Show(rm.getstring("str11") & DataGridView1.Rows(mySelRow).Cells(1).Value & " ]?", rm.getstring("str12"), MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = DialogResult.Cancel Then
             Exit Sub
         End If
-        ' Despite the name, this is the row's id from hidden column 4.
-        DeviceNum = DataGridView1.Rows(mySelRow).Cells(4).Value
+        DeviceId = DataGridView1.Rows(mySelRow).Cells(4).Value
         delJQSQL = "delete from machineinfo where id=?"
-        AdoCommand(delJQSQL, DeviceNum).Execute()
+        AdoCommand(delJQSQL, DeviceId).Execute()
         ' The row is removed without a reload, so the numbers in column 0 stay as they were until
         ' the next load.
         DataGridView1.Rows(mySelRow).DataBoundItem.Delete()
@@ -229,7 +228,7 @@ L1:
         Return cmd
     End Function
 
-    Private Sub ToolStripButton5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnBack.Click
+    Private Sub tsbtnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbtnBack.Click
         Me.Dispose(True)
     End Sub
 

@@ -9,10 +9,7 @@ Public Class FrmReport1
     ''' resource set.
     ''' </summary>
     Dim rm As Object = New System.Resources.ResourceManager("quadano.FrmXCjgCx", System.Reflection.Assembly.GetExecutingAssembly())
-    ''' <summary>
-    ''' Handles FormClosed, not FormClosing, so disposal runs only after the window has closed.
-    ''' </summary>
-    Private Sub FrmReport1_Closing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.FormClosed
+    Private Sub FrmReport1_FormClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.FormClosed
         Me.Dispose()
     End Sub
 
