@@ -48,7 +48,6 @@ Module ConnDB
 
     Public Function connMyDb() As Boolean
         On Error GoTo Err
-        Dim myacessconst As String
         Dim myAccessDbPath As String
         Dim DBConfig As String = ""
         Dim mydbstr As String

@@ -39,9 +39,8 @@ Module DownloadData
     End Function
 
     Public Function OpenPort(ByVal SerialPort1 As SerialPort, ByVal port As String) As Boolean
-        Dim IsOpen As Boolean = False
         Try
-            SerialPort1.BaudRate = Val(9600)
+            SerialPort1.BaudRate = 9600
             ' Setting PortName throws on an open port, so SerialPort1 must be closed before this
             ' call. Any exception returns False.
             SerialPort1.PortName = port
@@ -49,8 +48,7 @@ Module DownloadData
             SerialPort1.StopBits = StopBits.One
             SerialPort1.Parity = Parity.None
             SerialPort1.Open()
-            IsOpen = SerialPort1.IsOpen
-            Return IsOpen
+            Return SerialPort1.IsOpen
         Catch ex As Exception
             Return False
         End Try

@@ -8,15 +8,14 @@ Public Class FrmDeviceGL
         InitializeComponent()
     End Sub
     Public Sub LoadDevice()
-        Dim dt, dt_all As DataTable
-        Dim selectSql1, selectSql2, routeFilter As String
+        Dim dt_all As DataTable
+        Dim selectSql1, routeFilter As String
 
         Dim cmd1 As New OleDb.OleDbCommand()
-        Dim da1 As New OleDb.OleDbDataAdapter()
-        Dim ds As New DataSet
+        Dim da1 As OleDb.OleDbDataAdapter
         Dim cn As New OleDb.OleDbConnection(constr)
         cn.Open()
-        Dim route_id As String, route_name As String
+        Dim route_id As String
         If TreeViewRoute.Nodes.Count = 0 Then
             cn.Close()
             Exit Sub
@@ -25,7 +24,6 @@ Public Class FrmDeviceGL
         ' The root node carries no ToolTipText, so selecting it leaves route_id empty and lists
         ' devices on every route.
         route_id = TreeViewRoute.SelectedNode.ToolTipText
-        route_name = TreeViewRoute.SelectedNode.Text
 
         If route_id = "" Then
             routeFilter = ""
@@ -114,12 +112,12 @@ Public Class FrmDeviceGL
             Exit Sub
         End If
         ' Rows are ordered by id, so this scrolls to the highest id.
-        Me.DataGridView1.FirstDisplayedScrollingRowIndex() = Me.DataGridView1.Rows.Count - 1
+        Me.DataGridView1.FirstDisplayedScrollingRowIndex = Me.DataGridView1.Rows.Count - 1
 
         '-----------------
     End Sub
     Public Sub loadTreeViewRoute()
-        Dim rs, rs2 As New ADODB.Recordset
+        Dim rs As New ADODB.Recordset
         Dim sql As String
         Dim myNode As System.Windows.Forms.TreeNode
         Dim i As Integer
@@ -147,7 +145,6 @@ Public Class FrmDeviceGL
         End If
         rs.Close()
         rs = Nothing
-        rs2 = Nothing
         If TreeViewRoute.Nodes.Count = 0 Then
             Exit Sub
         End If
@@ -285,7 +282,7 @@ L1:
         Dim comport As New System.IO.Ports.SerialPort
         Dim MachNum As String, rs As ADODB.Recordset, sql As String
 
-        If usbport.Text.ToString.Trim = "" Then
+        If usbport.Text.Trim = "" Then
             MessageBox.Show(rm.getstring("str13"), rm.getstring("str12"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -315,7 +312,7 @@ L1:
         If DataGridView1.Rows.Count = 0 Then
             Exit Sub
         End If
-        Me.DataGridView1.FirstDisplayedScrollingRowIndex() = Me.DataGridView1.Rows.Count - 1
+        Me.DataGridView1.FirstDisplayedScrollingRowIndex = Me.DataGridView1.Rows.Count - 1
     End Sub
 
     Private Sub FrmDeviceGL_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
@@ -334,12 +331,11 @@ L1:
     End Sub
 
     Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton4.Click
-        Dim comport As New System.IO.Ports.SerialPort
-        Dim MachNum As String, updatesjSQL As String, intcount As Integer, i As Integer
+        Dim MachNum As String, intcount As Integer, i As Integer
         Dim rs, rs2 As New ADODB.Recordset
         intcount = 0
         i = 0
-        Dim notAddMachNum As String, sql As String
+        Dim sql As String
 
 
         ' Only device numbers with more than one reading record are offered. A number seen once is
@@ -367,7 +363,7 @@ L1:
                 LoadDevice()
                 DataGVBcolor()
                 If DataGridView1.Rows.Count > 0 Then
-                    Me.DataGridView1.FirstDisplayedScrollingRowIndex() = Me.DataGridView1.Rows.Count - 1
+                    Me.DataGridView1.FirstDisplayedScrollingRowIndex = Me.DataGridView1.Rows.Count - 1
                 End If
 
                 rs2.MoveNext()

@@ -24,8 +24,7 @@ Public Class FrmReport1
             Exit Sub
         End If
         Dim mycmd As OleDbCommand = New OleDbCommand
-        Dim da As New OleDbDataAdapter
-        Dim ds As New DataSet
+        Dim da As OleDbDataAdapter
         Using connection As New OleDbConnection(constr)
             connection.Open()
             mycmd.CommandText = myReportStr1
