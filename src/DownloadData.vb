@@ -103,7 +103,6 @@ Module DownloadData
     End Function
     Public Function downLogFromDevice(ByVal SerialPort1 As SerialPort, ByVal usbport As String) As Boolean
         Dim nl(0) As Byte, l As Integer, bInByte() As Byte, loghd As Integer, logha As String, vrecord As Long
-        ReDim nl(0)
         logha = ""
         cslng = 0
         Dim IsConnect As Boolean = ConnectDivce(SerialPort1, usbport)
@@ -211,7 +210,6 @@ Module DownloadData
     End Function
     Public Function GetMachNum(ByVal SerialPort1 As SerialPort, ByVal usbport As String) As String '获取设卡器自编
         Dim nl(0) As Byte, l As Integer, bInByte() As Byte, logha As String
-        ReDim nl(0)
         logha = ""
         Try
             Dim IsConnect As Boolean = ConnectDivce(SerialPort1, usbport)
@@ -628,11 +626,7 @@ L0:
         ' Records hold no year. A month later than the current one is taken as last year, so in
         ' January a record for month 12 gets the previous year.
         If CInt(Trim(Str(ymx))) > Month(Now) Then
-            If Month(Now) = 2 Then
-                yy = Year(Now) - 1
-            Else
-                yy = Year(Now) - 1
-            End If
+            yy = Year(Now) - 1
         Else
             yy = Year(Now)
         End If

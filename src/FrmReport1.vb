@@ -1,8 +1,4 @@
-Imports System.Xml
-
 Imports System.Data.OleDb
-Imports System.Data.SqlClient
-Imports System.Text
 Public Class FrmReport1
     ''' <summary>
     ''' Declared as Object, so GetString is bound late at run time. Captions come from the FrmXCjgCx

@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.Data.SqlClient
 Public Class FrmReport2
 
     Private Sub FrmReport2_FormClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.FormClosed

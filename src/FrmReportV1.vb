@@ -1,6 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Data.SqlClient
-
 Public Class FrmReportV1
 
 
