@@ -42,7 +42,6 @@ Module TestSupport
 
     ''' <summary>
     ''' Once a visible form of the given type name opens (a dialog or message box), runs answer on it.
-    ''' The texts of the message boxes answered are kept in Messages.
     ''' </summary>
     Function Answer(ByVal typeName As String, ByVal respond As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 100}
